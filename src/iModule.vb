@@ -187,7 +187,7 @@ error_:
         Dim i As Integer
         Dim buf As String = ""
 
-        Dim bytUtf8(wk.Length) As Byte
+        Dim bytUtf8(wk.Length \ 2 - 1) As Byte
         Dim k As Integer = 0
 
         ' Every four hex characters make two bytes, so "E381" gives E3 and 81.
