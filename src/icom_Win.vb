@@ -101,9 +101,13 @@ Namespace Global.iClassLibrary
             End Using
         End Function
 
-        '// ファイルを関連付けられたプログラムで開きます。
+        '// ファイルを関連付けられたプログラムで開きます。Unix では xdg-open が開きます。
         Public Sub GO_exe2(ByVal path As String)
-            Process.Start(path)
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                Process.Start("xdg-open", """" & path.Replace("\"c, "/"c) & """")
+            Else
+                Process.Start(path)
+            End If
         End Sub
 
     End Module
