@@ -56,9 +56,16 @@ Public Class ChangeTests
     End Sub
 
     <Fact>
-    Public Sub ConnectionTestReadsTodaysChange()
+    Public Sub ConnectionTestReadsTodaysChangeOrShowsTheError()
         Dim f As Form1 = Prepare()
         Assert.Equal({"1000000001|接続成功です。"}, Answer(Sub() f.ButtonExi4.PerformClick()))
+        Pg("SAMPLEDB", "ALTER ROLE ""USER_ID"" PASSWORD 'changed'")
+        Try
+            Npgsql.NpgsqlConnection.ClearAllPools()
+            Assert.StartsWith("接続エラー|", Answer(Sub() f.ButtonExi4.PerformClick()).Single)
+        Finally
+            Pg("SAMPLEDB", "ALTER ROLE ""USER_ID"" PASSWORD 'PASSWORD'", "changed")
+        End Try
     End Sub
 
     <Fact>

@@ -97,4 +97,40 @@ Public Class FormTests
         f.Close()
     End Sub
 
+    <Fact>
+    Public Sub ChoosingAFileFillsItsBoxOrAsksAgain()
+        Dim f As Form1 = Start()
+        Answer(Sub() Raise(f.PictureBox5, "OnClick", EventArgs.Empty))
+        Assert.EndsWith("/ZenErr.txt", f.TextBoxEx5.Text)
+        Assert.Equal("エラー|開くファイルを選択して下さい。", Answer(Sub() Raise(f.PictureBox4, "OnClick", EventArgs.Empty), DialogResult.Cancel).Last)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub OpeningAFileHandsItOnOrSaysItIsMissing()
+        Dim f As Form1 = Start()
+        f.TextBoxEx5.Text = Dir & "none.txt"
+        Assert.Equal({Dir & "none.txt|指定のファイルが見つかりませんでした。"}, Answer(Sub() Raise(f.PictureBox6, "OnClick", EventArgs.Empty)))
+        Assert.Empty(Answer(Sub() Raise(f.PictureBox1, "OnClick", EventArgs.Empty)))
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ControlsColourFollowsTheFocusAndNumberModeTakesDigits()
+        Dim f As Form1 = Start()
+        f.TextBoxEx1.Focus()
+        Assert.Equal(Color.Gold, f.TextBoxEx1.BackColor)
+        f.ButtonExi2.Focus()
+        Assert.Equal(SystemColors.Window, f.TextBoxEx1.BackColor)
+        Assert.Equal(Color.Salmon, f.ButtonExi2.BackColor)
+        f.TextBoxEx1.Focus()
+        Assert.Equal(SystemColors.Control, f.ButtonExi2.BackColor)
+        Dim digit As New KeyPressEventArgs("1"c), letter As New KeyPressEventArgs("a"c)
+        Raise(f.TextBoxEx1, "OnKeyPress", digit)
+        Raise(f.TextBoxEx1, "OnKeyPress", letter)
+        Assert.False(digit.Handled)
+        Assert.True(letter.Handled)
+        f.Close()
+    End Sub
+
 End Class

@@ -6,16 +6,18 @@ Imports Npgsql
 ' behind the two stand-ins are read and set up directly.
 Module Ui
 
-    ' Runs act while each modal message is answered in turn (OK when no answer is left); returns
+    ' Runs act while each modal message or dialog is answered in turn (OK, its accept button, when no
+    ' answer is left); returns
     ' each message as "title|text".
     Public Function Answer(ByVal act As Action, ByVal ParamArray answers() As DialogResult) As List(Of String)
         Dim said As New List(Of String), left As New Queue(Of DialogResult)(answers)
         Using t As New Timer With {.Interval = 50}
             AddHandler t.Tick, Sub()
                                    For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
-                                       If f.Modal AndAlso f.DialogResult = DialogResult.None Then
+                                       If f.Modal AndAlso f.Visible Then
                                            said.Add(f.Text & "|" & Texts(f))
-                                           f.DialogResult = If(left.Count > 0, left.Dequeue, DialogResult.OK)
+                                           Dim r As DialogResult = If(left.Count > 0, left.Dequeue, DialogResult.OK)
+                                           If r = DialogResult.OK AndAlso f.AcceptButton IsNot Nothing Then f.AcceptButton.PerformClick() Else f.DialogResult = r
                                        End If
                                    Next
                                End Sub
@@ -36,11 +38,16 @@ Module Ui
         Return f
     End Function
 
+    ' Raises an event of a control as a click or a key would (a PictureBox has no PerformClick).
+    Public Sub Raise(ByVal c As Control, ByVal name As String, ByVal e As EventArgs)
+        GetType(Control).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
+    End Sub
+
     Public ReadOnly Dir As String = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c) & "/"
 
     ' Runs sql on the election database (db "senkyo") or the registry ("SAMPLEDB"); returns the first column of each row.
-    Public Function Pg(ByVal db As String, ByVal sql As String) As List(Of String)
-        Dim cs As String = If(db = "SAMPLEDB", "Host=localhost;Database=SAMPLEDB;Username=USER_ID;Password=PASSWORD",
+    Public Function Pg(ByVal db As String, ByVal sql As String, Optional ByVal pwd As String = "PASSWORD") As List(Of String)
+        Dim cs As String = If(db = "SAMPLEDB", "Host=localhost;Database=SAMPLEDB;Username=USER_ID;Password=" & pwd,
                               "Host=localhost;Database=senkyo;Username=senkyo;Password=senkyo")
         Dim rows As New List(Of String)
         Using con As New NpgsqlConnection(cs), cmd As New NpgsqlCommand(sql, con)
