@@ -13,7 +13,7 @@ fi
 if ! locale -a | grep -qx ja_JP.utf8; then
     sed -i 's/^# *\(ja_JP.UTF-8 UTF-8\)/\1/' /etc/locale.gen && locale-gen >/dev/null
 fi
-pg_ctlcluster $(pg_lsclusters -h | awk 'NR==1 {print $1, $2}') start 2>/dev/null || true
+pg_ctlcluster $(pg_lsclusters -h | awk 'NR==1 {print $1, $2}') start >/dev/null 2>&1 || true
 until pg_isready -q; do sleep 0.5; done
 
 # make_db ROLE PASSWORD DATABASE FILE...: the role and database, and the files loaded once.
