@@ -304,7 +304,7 @@ Public Class Form1
         Dim dfs As System.IO.FileStream, STMw As System.IO.StreamWriter
         Dim sMTask(80, 2) As String, Task As Integer = 1, stm As System.IO.FileStream
         Dim STMr As System.IO.StreamReader
-        Dim ZT013_SIKAKU_DATA2 As Integer
+        Dim ZT013_SIKAKU_DATA2 As Long
         Dim s選挙人区分 As String
 
         '// ******************************************************
@@ -342,6 +342,8 @@ Public Class Form1
                         UF.d_転予場2 = CInt("0" + Wkari(1).Trim)
                     Case Else
                         ret = iMsg("データベース取得の【i】項目に、予定されてない文字が有ります。" + vbCrLf + Wkari(0), 10, "設定エラー", "DOK", Col, Me)
+                        STMr.Close()
+                        stm.Close()
                         Exit Sub
                 End Select
             End If
@@ -354,7 +356,7 @@ Public Class Form1
         sLin = 0
         nCnt = 0
         '//  読込件数をセットします。
-        nRno = Integer.Parse("0" + TextBoxEx1.Text)
+        nRno = Integer.Parse("0" + TextBoxEx1.Text, Globalization.NumberStyles.AllowThousands)
         If System.IO.File.Exists(TextBoxEx5.Text) Then Kill(TextBoxEx5.Text)
         dfs = System.IO.File.OpenWrite(TextBoxEx5.Text)
         STMw = New System.IO.StreamWriter(dfs, System.Text.Encoding.Unicode)
@@ -378,56 +380,64 @@ Public Class Form1
                 Next
                 MySql = iLeft(MySql, Len(MySql) - 2)
                 MySql = MySql + ") VALUES("
-                For Ksw = 1 To 80   '//   項目数_最大SET
-                    If sMTask(Ksw, 0) <> "" Then
-                        Select Case sMTask(Ksw, 0)
-                            Case "執行日"
-                                MySql = MySql + "'" + Day_Conv(ComboBox1.SelectedItem, "S/") + "',"
-                            Case "名簿区分"
-                                If cmb_kbn.SelectedIndex = 0 Then s選挙人区分 = 0 Else s選挙人区分 = 9
-                                MySql = MySql + "'" + s選挙人区分 + "',"
-                            Case "バーコード"
-                                MySql = MySql + "'" + Replace(iLeft(Area1 + "00000", 11), "'", "''") + "',"
-                            Case "国籍区分"
-                                MySql = MySql + "'0',"
-                            Case "選挙人属性"
-                                MySql = MySql + "'1',"
-                            Case "特定外字フラグ"
-                                MySql = MySql + "'0',"
-                            Case "UpdateTime"
-                                MySql = MySql + "'" + Day_Conv(Now(), "S/") + "',"
-                            Case "UpdateUser"
-                                MySql = MySql + "'SYSLINK')"
-                            Case "投票区コード"
-                                ZTcd = iRight(CStr(iString(BCD.tk, "0")) & Wkari(CInt(sMTask(Ksw, 1)) - 1), BCD.tk)
-                                MySql = MySql + "'" + Replace(ZTcd, "'", "''") + "',"
-                            Case Else
-                                Select Case sMTask(Ksw, 2)
-                                    Case "N"
-                                        ZTcd = "0" + Wkari(CInt(sMTask(Ksw, 1)) - 1)
-                                        MySql = MySql + CInt(ZTcd).ToString + ","
-                                    Case "H"
-                                        MySql = MySql + "'" + Replace(Wkari(CInt(sMTask(Ksw, 1)) - 1), "'", "''") + "',"
-                                    Case "D"
-                                        MySql = MySql + "'" + Replace(Day_Conv(Wkari(CInt(sMTask(Ksw, 1)) - 1), "S"), "'", "''") + "',"
-                                    Case "Z"
-                                        MySql = MySql + " N'" + Replace(Wkari(sMTask(Ksw, 1) - 1), "'", "''") + "',"
-                                End Select
-                        End Select
+                Try
+                    For Ksw = 1 To 80   '//   項目数_最大SET
+                        If sMTask(Ksw, 0) <> "" Then
+                            Select Case sMTask(Ksw, 0)
+                                Case "執行日"
+                                    MySql = MySql + "'" + Day_Conv(ComboBox1.SelectedItem, "S/") + "',"
+                                Case "名簿区分"
+                                    If cmb_kbn.SelectedIndex = 0 Then s選挙人区分 = 0 Else s選挙人区分 = 9
+                                    MySql = MySql + "'" + s選挙人区分 + "',"
+                                Case "バーコード"
+                                    MySql = MySql + "'" + Replace(iLeft(Area1 + "00000", 11), "'", "''") + "',"
+                                Case "国籍区分"
+                                    MySql = MySql + "'0',"
+                                Case "選挙人属性"
+                                    MySql = MySql + "'1',"
+                                Case "特定外字フラグ"
+                                    MySql = MySql + "'0',"
+                                Case "UpdateTime"
+                                    MySql = MySql + "'" + Day_Conv(Now(), "S/") + "',"
+                                Case "UpdateUser"
+                                    MySql = MySql + "'SYSLINK')"
+                                Case "投票区コード"
+                                    ZTcd = iRight(CStr(iString(BCD.tk, "0")) & Wkari(CInt(sMTask(Ksw, 1)) - 1), BCD.tk)
+                                    MySql = MySql + "'" + Replace(ZTcd, "'", "''") + "',"
+                                Case Else
+                                    Select Case sMTask(Ksw, 2)
+                                        Case "N"
+                                            ZTcd = "0" + Wkari(CInt(sMTask(Ksw, 1)) - 1)
+                                            MySql = MySql + CLng(ZTcd).ToString + ","
+                                        Case "H"
+                                            MySql = MySql + "'" + Replace(Wkari(CInt(sMTask(Ksw, 1)) - 1), "'", "''") + "',"
+                                        Case "D"
+                                            MySql = MySql + "'" + Replace(Day_Conv(Wkari(CInt(sMTask(Ksw, 1)) - 1), "S"), "'", "''") + "',"
+                                        Case "Z"
+                                            MySql = MySql + " N'" + Replace(Wkari(sMTask(Ksw, 1) - 1), "'", "''") + "',"
+                                    End Select
+                            End Select
 
-                        If sMTask(Ksw, 0) = "個人番号" Then
-                            ZT013_SIKAKU_DATA2 = CLng(Wkari(CInt(sMTask(Ksw, 1)) - 1))
-                        ElseIf sMTask(Ksw, 0) = "投票区コード" Then
-                            Area1 = iRight(CStr(iString(BCD.tk, "0")) & Wkari(CInt(sMTask(Ksw, 1)) - 1), BCD.tk)
-                        ElseIf sMTask(Ksw, 0) = "頁番号" Then
-                            Area1 = Area1 + iRight(CStr(iString(BCD.pj, "0")) & Wkari(CInt(sMTask(Ksw, 1)) - 1), BCD.pj)
-                        ElseIf sMTask(Ksw, 0) = "行番号" Then
-                            Area1 = Area1 + iRight(CStr(iString(BCD.gy, "0")) & Wkari(CInt(sMTask(Ksw, 1)) - 1), BCD.gy)
-                        ElseIf sMTask(Ksw, 0) = "性別" Then
-                            Area1 = Area1 + Wkari(CInt(sMTask(Ksw, 1)) - 1)
+                            If sMTask(Ksw, 0) = "個人番号" Then
+                                ZT013_SIKAKU_DATA2 = CLng(Wkari(CInt(sMTask(Ksw, 1)) - 1))
+                            ElseIf sMTask(Ksw, 0) = "投票区コード" Then
+                                Area1 = iRight(CStr(iString(BCD.tk, "0")) & Wkari(CInt(sMTask(Ksw, 1)) - 1), BCD.tk)
+                            ElseIf sMTask(Ksw, 0) = "頁番号" Then
+                                Area1 = Area1 + iRight(CStr(iString(BCD.pj, "0")) & Wkari(CInt(sMTask(Ksw, 1)) - 1), BCD.pj)
+                            ElseIf sMTask(Ksw, 0) = "行番号" Then
+                                Area1 = Area1 + iRight(CStr(iString(BCD.gy, "0")) & Wkari(CInt(sMTask(Ksw, 1)) - 1), BCD.gy)
+                            ElseIf sMTask(Ksw, 0) = "性別" Then
+                                Area1 = Area1 + Wkari(CInt(sMTask(Ksw, 1)) - 1)
+                            End If
                         End If
-                    End If
-                Next Ksw
+                    Next Ksw
+                Catch ex As Exception
+                    STMw.WriteLine("   " & Format(sLin, "###,##0") & ": 選挙人台帳 INSERTエラー") '//
+                    STMw.WriteLine(strLin)
+                    STMw.Flush()
+                    nCnt += 1
+                    GoTo ZNEXT
+                End Try
                 Try
                     ret = db_put(cmd, 1)
                     If ret = 0 Then
@@ -483,6 +493,7 @@ Public Class Form1
                 End If
 
             End If
+ZNEXT:
             sLin += 1
             TextBoxEx1.Text = Format(sLin, "###,##0")
             TextBoxEx1.Refresh()

@@ -44,18 +44,21 @@ Public Class FormTests
     Public Sub FullImportInsertsRowsAndLogsErrors()
         Pg("senkyo", "DELETE FROM 選挙人台帳; DELETE FROM 選挙人異動情報")
         WriteLog()
-        Dim row As String = "1000000001,5,12,3,1,山田太郎,ﾔﾏﾀﾞﾀﾛｳ,19800102,東京都千代田区,2,482011,20261201" & New String(","c, 63)
-        File.WriteAllLines(Dir & "meibo.csv", {row, row, "1,2,3"}, Text.Encoding.Unicode)
+        Dim row As String = "3000000001,5,12,3,1,山田太郎,ﾔﾏﾀﾞﾀﾛｳ,19800102,東京都千代田区,2,482011,20261201" & New String(","c, 63)
+        File.WriteAllLines(Dir & "meibo.csv", Enumerable.Repeat("1,2,3", 1000), Text.Encoding.Unicode)
         Dim f As Form1 = Start()
         f.TextBoxEx4.Text = Dir & "meibo.csv"
+        Answer(Sub() f.ButtonExi2.PerformClick(), DialogResult.Yes)
+        Assert.Equal("1,000", f.TextBoxEx1.Text)
+        File.WriteAllLines(Dir & "meibo.csv", {row, row, "1,2,3", row.Replace("3000000001,5,12", "3000000002,5,x")}, Text.Encoding.Unicode)
         Dim said As List(Of String) = Answer(Sub() f.ButtonExi2.PerformClick(), DialogResult.Yes)
         Assert.Equal(2, said.Count)
-        Assert.StartsWith("完了通知|読込みが終了しましたが、2件 エラーが有ります。", said(1))
-        Assert.Equal({"1000000001 0 005 00500120031 山田太郎 19800102 SYSLINK"},
+        Assert.StartsWith("完了通知|読込みが終了しましたが、3件 エラーが有ります。", said(1))
+        Assert.Equal({"3000000001 0 005 00500120031 山田太郎 19800102 SYSLINK"},
                      Pg("senkyo", "SELECT concat_ws(' ', 個人番号, 名簿区分, 投票区コード, バーコード, 氏名, 生年月日, UpdateUser) FROM 選挙人台帳 WHERE 執行日 = '2027-07-25'"))
-        Assert.Contains("1000000001 11 20261201", Pg("senkyo", "SELECT concat_ws(' ', 個人番号, 異動事由コード, 異動日) FROM 選挙人異動情報"))
+        Assert.Equal({"3000000001 11 20261201"}, Pg("senkyo", "SELECT DISTINCT concat_ws(' ', 個人番号, 異動事由コード, 異動日) FROM 選挙人異動情報"))
         Dim log() As String = File.ReadAllLines(Dir & "ZenErr.txt", Text.Encoding.Unicode)
-        Assert.Equal({"   1: 選挙人台帳 重複エラー", "   2: カンマ不足"}, log.Where(Function(l) l.StartsWith("   ")))
+        Assert.Equal({"   1: 選挙人台帳 重複エラー", "   2: カンマ不足", "   3: 選挙人台帳 INSERTエラー"}, log.Where(Function(l) l.StartsWith("   ")))
     End Sub
 
     <Fact>
