@@ -693,7 +693,7 @@ ZNEXT:
                     idr(1).Close()
 
                     MySql = "UPDATE 選挙人台帳 SET"
-                    MySql = MySql & " 異動先自治体コード = " & "" & mRS.Fields("ZT003_TENKK_JTITAI_CD").value & ","
+                    MySql = MySql & " 異動先自治体コード = '" & Replace("" & mRS.Fields("ZT003_TENKK_JTITAI_CD").value, "'", "''") & "',"
                     MySql = MySql + " 異動先住所１ = N'" + Replace(s上申先, "'", "''") + "',"
                     MySql = MySql + " 異動先住所２ = N'" + Replace(s従事先, "'", "''") + "',"
                     MySql = MySql + " 修正日 = '" + Day_Conv(Now, "S/") + "'"     '異動_UpdateTime
@@ -754,6 +754,7 @@ ZNEXT:
                     MySql = MySql + " 異動日 = " + Day_Conv(CStr(mRS.Fields("ZT003_IDO_YMD").value), "S") + ","             '//  異動日　で更新
                     MySql = MySql + " 異動処理日 = GETDATE()"
                     MySql = MySql & " WHERE 個人番号 = " & CLng(mRS.Fields("ZT001_ZTKJN_NO").value)
+                    MySql = MySql + " AND 異動事由コード = " + Wrk
                     ret = db_put(cmd, 1)
                     idr(1).Close()
                     If ret = 0 Then
