@@ -137,7 +137,7 @@ Public Class Form1
     End Sub
 
 
-    Private Sub Form1_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Leave
+    Private Sub Form1_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Leave, MyBase.FormClosed
         Try
             con.Close()                 '//  データベース 使用終了
             ORcon.Close()               '//ORC
