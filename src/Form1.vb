@@ -681,12 +681,12 @@ ZNEXT:
                     s異動日 &= "" & mRS.Fields("GAD3").value
                     s異動日 &= "" & mRS.Fields("GAD4").value
                     s異動日 &= "" & mRS.Fields("GAD5").value
-                    s異動日 = UFT8_Uni(s異動日)
+                    s異動日 = UTF8_Uni(s異動日)
                     s異動日 = s異動日.TrimEnd(" "c)
                     s上申先 = iLeft(s異動日, 30)
 
                     s異動日 = "" & mRS.Fields("GAD6").value
-                    s異動日 = UFT8_Uni(s異動日)
+                    s異動日 = UTF8_Uni(s異動日)
                     s異動日 = s異動日.TrimEnd(" "c)
                     s従事先 = iLeft(s異動日, 30)
 
@@ -819,12 +819,12 @@ kariroc:
                       mRS.Fields("ZT003_JKDJU_NO").value & "," & _
                       mRS.Fields("ZT003_IDO_YMD").value & "," & _
                       mRS.Fields("ZT003_TENKK_JTITAI_CD").value & "," & _
-                      UFT8_Uni("" & mRS.Fields("GAD1").value) & "," & _
-                      UFT8_Uni("" & mRS.Fields("GAD2").value) & "," & _
-                      UFT8_Uni("" & mRS.Fields("GAD3").value) & "," & _
-                      UFT8_Uni("" & mRS.Fields("GAD4").value) & "," & _
-                      UFT8_Uni("" & mRS.Fields("GAD5").value) & "," & _
-                      UFT8_Uni("" & mRS.Fields("GAD6").value) & "," & _
+                      UTF8_Uni("" & mRS.Fields("GAD1").value) & "," & _
+                      UTF8_Uni("" & mRS.Fields("GAD2").value) & "," & _
+                      UTF8_Uni("" & mRS.Fields("GAD3").value) & "," & _
+                      UTF8_Uni("" & mRS.Fields("GAD4").value) & "," & _
+                      UTF8_Uni("" & mRS.Fields("GAD5").value) & "," & _
+                      UTF8_Uni("" & mRS.Fields("GAD6").value) & "," & _
                       mRS.Fields("ZT003_DEL_F").value
 
             STMw.WriteLine(s異動日)

@@ -183,7 +183,7 @@ Module iModule
 error_:
         Exit Function
     End Function
-    Public Function UFT8_Uni(ByVal wk As String) As String
+    Public Function UTF8_Uni(ByVal wk As String) As String
         Dim i As Integer
         Dim buf As String = ""
 

@@ -72,7 +72,7 @@ Public Class ChangeTests
 
     <Fact>
     Public Sub Utf8HexIsDecodedWithNothingAfterIt()
-        Assert.Equal("あAB", UFT8_Uni("E381824142"))
+        Assert.Equal("あAB", UTF8_Uni("E381824142"))
     End Sub
 
 End Class
