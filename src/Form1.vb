@@ -597,7 +597,7 @@ ZNEXT:
 
     Private Sub IdoGo(ByVal sw As Boolean)
         Dim iCount As Integer, s異動日 As String, mRS As Object, Wrk As String = ""
-        Dim s上申先 As String, s従事先 As String
+        Dim s異動先住所１ As String, s異動先住所２ As String
         Dim sMeibo() As String, ix As Integer
         Dim dfs As System.IO.FileStream, STMw As System.IO.StreamWriter, t_code As String
 
@@ -674,7 +674,7 @@ ZNEXT:
 
                 t_code = iRight("00" & mRS.Fields("ZT003_JKDJU_NO").value, 2)   '//    資格コード
                 If t_code = "03" OrElse t_code = "10" Then
-                    s上申先 = "" : s従事先 = ""
+                    s異動先住所１ = "" : s異動先住所２ = ""
 
                     s異動日 = "" & mRS.Fields("GAD1").value
                     s異動日 &= "" & mRS.Fields("GAD2").value
@@ -683,19 +683,19 @@ ZNEXT:
                     s異動日 &= "" & mRS.Fields("GAD5").value
                     s異動日 = UTF8_Uni(s異動日)
                     s異動日 = s異動日.TrimEnd(" "c)
-                    s上申先 = iLeft(s異動日, 30)
+                    s異動先住所１ = iLeft(s異動日, 30)
 
                     s異動日 = "" & mRS.Fields("GAD6").value
                     s異動日 = UTF8_Uni(s異動日)
                     s異動日 = s異動日.TrimEnd(" "c)
-                    s従事先 = iLeft(s異動日, 30)
+                    s異動先住所２ = iLeft(s異動日, 30)
 
                     idr(1).Close()
 
                     MySql = "UPDATE 選挙人台帳 SET"
                     MySql = MySql & " 異動先自治体コード = '" & Replace("" & mRS.Fields("ZT003_TENKK_JTITAI_CD").value, "'", "''") & "',"
-                    MySql = MySql + " 異動先住所１ = N'" + Replace(s上申先, "'", "''") + "',"
-                    MySql = MySql + " 異動先住所２ = N'" + Replace(s従事先, "'", "''") + "',"
+                    MySql = MySql + " 異動先住所１ = N'" + Replace(s異動先住所１, "'", "''") + "',"
+                    MySql = MySql + " 異動先住所２ = N'" + Replace(s異動先住所２, "'", "''") + "',"
                     MySql = MySql + " 修正日 = '" + Day_Conv(Now, "S/") + "'"     '異動_UpdateTime
                     MySql = MySql & " WHERE 個人番号 = " & CLng(mRS.Fields("ZT001_ZTKJN_NO").value)
                     ret = db_put(cmd, 1)
