@@ -148,7 +148,7 @@ Public Class Form1
 
     Private Sub ButtonExi1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonExi1.Click
         Dim Wkari() As String
-        Dim strDr As String, strLin As String
+        Dim strLin As String
         Dim stmSr As System.IO.FileStream, stmSw As System.IO.FileStream
         Dim STMr As System.IO.StreamReader, STMw As System.IO.StreamWriter
         Dim MaxB As Byte
@@ -160,7 +160,6 @@ Public Class Form1
         STMw = New System.IO.StreamWriter(stmSw, System.Text.Encoding.Default)
 
 
-        strDr = ""
         strLin = STMr.ReadLine
         Do While Not (strLin Is Nothing)
             Wkari = strLin.Split("="c)
@@ -267,7 +266,7 @@ Public Class Form1
 
     Private Sub ButtonExi2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonExi2.Click
         If ComboBox1.SelectedIndex = -1 Then
-            Dim rtn As Integer = iMsg("【執行日】が選択されておりません。", 30, "処理中断", "DOK", Col, Me)
+            ret = iMsg("【執行日】が選択されておりません。", 30, "処理中断", "DOK", Col, Me)
             Exit Sub
         End If
 
@@ -402,7 +401,7 @@ Public Class Form1
                                 Case "UpdateUser"
                                     MySql = MySql + "'SYSLINK')"
                                 Case "投票区コード"
-                                    ZTcd = iRight(CStr(iString(BCD.tk, "0")) & Wkari(CInt(sMTask(Ksw, 1)) - 1), BCD.tk)
+                                    ZTcd = iRight(iString(BCD.tk, "0") & Wkari(CInt(sMTask(Ksw, 1)) - 1), BCD.tk)
                                     MySql = MySql + "'" + Replace(ZTcd, "'", "''") + "',"
                                 Case Else
                                     Select Case sMTask(Ksw, 2)
@@ -421,11 +420,11 @@ Public Class Form1
                             If sMTask(Ksw, 0) = "個人番号" Then
                                 ZT013_SIKAKU_DATA2 = CLng(Wkari(CInt(sMTask(Ksw, 1)) - 1))
                             ElseIf sMTask(Ksw, 0) = "投票区コード" Then
-                                Area1 = iRight(CStr(iString(BCD.tk, "0")) & Wkari(CInt(sMTask(Ksw, 1)) - 1), BCD.tk)
+                                Area1 = iRight(iString(BCD.tk, "0") & Wkari(CInt(sMTask(Ksw, 1)) - 1), BCD.tk)
                             ElseIf sMTask(Ksw, 0) = "頁番号" Then
-                                Area1 = Area1 + iRight(CStr(iString(BCD.pj, "0")) & Wkari(CInt(sMTask(Ksw, 1)) - 1), BCD.pj)
+                                Area1 = Area1 + iRight(iString(BCD.pj, "0") & Wkari(CInt(sMTask(Ksw, 1)) - 1), BCD.pj)
                             ElseIf sMTask(Ksw, 0) = "行番号" Then
-                                Area1 = Area1 + iRight(CStr(iString(BCD.gy, "0")) & Wkari(CInt(sMTask(Ksw, 1)) - 1), BCD.gy)
+                                Area1 = Area1 + iRight(iString(BCD.gy, "0") & Wkari(CInt(sMTask(Ksw, 1)) - 1), BCD.gy)
                             ElseIf sMTask(Ksw, 0) = "性別" Then
                                 Area1 = Area1 + Wkari(CInt(sMTask(Ksw, 1)) - 1)
                             End If
@@ -461,24 +460,24 @@ Public Class Form1
                     MySql = MySql + CStr(ZT013_SIKAKU_DATA2) + ","   '//  選挙人台帳_個人管理コード
                     MySql = MySql + "'" + s選挙人区分 + "',"          '//  選挙人台帳_名簿区分
                     MySql = MySql + "'" + Day_Conv(ComboBox1.SelectedItem, "S/") + "',"      '//  選挙人台帳_執行日
-                    MySql = MySql + CStr(0) + ","                    '//  選挙人異動_一連番号
+                    MySql = MySql + "0,"                             '//  選挙人異動_一連番号
                     If Wkari(UF.d_異動事由 - 1) = "1" Then
-                        MySql = MySql + CStr(13) + ","          '//  選挙人異動_異動事由
+                        MySql = MySql + "13,"                   '//  選挙人異動_異動事由
                     ElseIf Wkari(UF.d_異動事由 - 1) = "2" Then
                         ZTcd = IIf(Wkari(UF.d_転確自 - 1) <> "", Wkari(UF.d_転確自 - 1), Wkari(UF.d_転予自 - 1))          '//  選挙人異動_異動先自治体コード
                         If iLeft(ZTcd, 2) = "48" Then
-                            MySql = MySql + CStr(11) + ","          '//  選挙人異動_異動事由
+                            MySql = MySql + "11,"                   '//  選挙人異動_異動事由
                         Else
-                            MySql = MySql + CStr(12) + ","          '//  選挙人異動_異動事由
+                            MySql = MySql + "12,"                   '//  選挙人異動_異動事由
                         End If
                     Else
-                        MySql = MySql + CStr(12) + ","          '//  選挙人異動_異動事由
+                        MySql = MySql + "12,"                   '//  選挙人異動_異動事由
                     End If
-                    MySql = MySql + CStr(0) + ","
+                    MySql = MySql + "0,"
                     '// 日付/時刻　変換  IIf(条件,真,偽)     条件が真の場合は“真”の値を、偽の場合は“偽”の値を返す
                     MySql = MySql + "'" + Replace(Day_Conv(IIf(Wkari(UF.d_転確日 - 1) <> "", Wkari(UF.d_転確日 - 1), Wkari(UF.d_転予日 - 1)), "S"), "'", "''") + "',"  '// 選挙人異動_異動日
                     MySql = MySql + "'" + Day_Conv(Now, "S/") + "',"  '// 選挙人異動_異動処理日
-                    MySql = MySql + CStr(0) + ","          '//  選挙人異動_特定外字フラグ
+                    MySql = MySql + "0,"                   '//  選挙人異動_特定外字フラグ
                     MySql = MySql + "'" + Day_Conv(Now, "S/") + "',"  '// 選挙人異動_UpdateTime
                     MySql = MySql + "'SYSLINK')"                       '// 選挙人異動_UpdateUser
                     Try
@@ -772,12 +771,12 @@ ZNEXT:
                             MySql = MySql & CLng(mRS.Fields("ZT001_ZTKJN_NO").value) & ","   '選挙人異動_個人管理コード
                             MySql = MySql + "'" + sMeibo(ix) + "',"                                                      '選挙人異動_名簿区分
                             MySql = MySql + "'" + Day_Conv(ComboBox1.SelectedItem, "S/") + "',"                         '選挙人異動_執行日
-                            MySql = MySql + CStr(0) + ","                                                       '選挙人異動_一連番号
+                            MySql = MySql + "0,"                                                                '選挙人異動_一連番号
                             MySql = MySql + Wrk + ","                                                                   '選挙人異動_異動事由
-                            MySql = MySql + CStr(0) + ","
-                            MySql = MySql + "" + Day_Conv(CStr(mRS.Fields("ZT003_IDO_YMD").value), "S") + ","             '//  異動日
+                            MySql = MySql + "0,"
+                            MySql = MySql + Day_Conv(CStr(mRS.Fields("ZT003_IDO_YMD").value), "S") + ","                  '//  異動日
                             MySql = MySql + "GETDATE(),"                                                                '//  異動処理日
-                            MySql = MySql + CStr(0) + ","          '//  選挙人異動_特定外字フラグ
+                            MySql = MySql + "0,"                   '//  選挙人異動_特定外字フラグ
                             MySql = MySql + "GETDATE(),"  '// 選挙人異動_UpdateTime
                             MySql = MySql + "'SYSLINK')"                       '// 選挙人異動_UpdateUser
                             ret = db_put(cmd, 1)
@@ -843,23 +842,21 @@ kariroc:
         Dim stmSr As System.IO.FileStream, stmSw As System.IO.FileStream
         Dim STMr As System.IO.StreamReader, STMw As System.IO.StreamWriter
 
-        Dim strDr As String, strLin As String, MaxB As Byte
+        Dim strLin As String
 
-        MaxB = 0
         stmSr = New System.IO.FileStream(App & "異動ﾛｸﾞ.txt", System.IO.FileMode.Open, System.IO.FileAccess.Read)
         STMr = New System.IO.StreamReader(stmSr, System.Text.Encoding.Default)
         stmSw = System.IO.File.OpenWrite(App & "異動ﾛｸﾞNEW.txt")
         STMw = New System.IO.StreamWriter(stmSw, System.Text.Encoding.Default)
 
 
-        strDr = ""
         strLin = STMr.ReadLine
         Do While Not (strLin Is Nothing)
             STMw.WriteLine(strLin)
             strLin = STMr.ReadLine
         Loop
         Dim lastWk(5) As String
-        lastWk(0) = Day_Conv(CStr(Now()), "S")       ' //  ｼｽﾃﾑ  今日の日付
+        lastWk(0) = Day_Conv(Now(), "S")             ' //  ｼｽﾃﾑ  今日の日付
         lastWk(1) = TimeNow("S:", 0)      ' //  ｼｽﾃﾑ  現在の時刻
         lastWk(2) = ","
         lastWk(3) = Day_Conv(TextBoxEx27.Text, "S")       ' //  取得期間 開始日
