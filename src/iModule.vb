@@ -55,7 +55,7 @@ Module iModule
 
         ' Returns 1 if any character was replaced, otherwise 0. Empty or Nothing input leaves both
         ' outputs empty.
-        DataBun = "0"
+        DataBun = 0
 
         SJIS = ""
         UNI = ""
@@ -72,7 +72,7 @@ Module iModule
             If Chr(sjs) <> ChrW(uni2) Then
                 SJIS = SJIS & "☆"
                 UNI = UNI & "\u" & uni2.ToString & "?"
-                DataBun = "1"
+                DataBun = 1
             Else
                 SJIS = SJIS & Chr(sjs)
                 UNI = UNI & Chr(sjs)
@@ -218,7 +218,6 @@ error_:
         Dim d(1) As String
         Dim ret As Byte
         Dim dec As Byte
-        Dim ar() As String
 
         ret = 0
 
@@ -234,13 +233,11 @@ error_:
         d(0) = tmp.Substring(0, 1)
         d(1) = tmp.Substring(1, 1)
 
-        ar = d
-
         For i = 0 To 1
 
             ' Only uppercase A to F are mapped, and any other non-digit makes Integer.Parse throw.
             ' For example, "E3" gives 14*16+3 = 227.
-            Select Case ar(i)
+            Select Case d(i)
                 Case "A"
                     dec = 10
                 Case "B"
@@ -254,7 +251,7 @@ error_:
                 Case "F"
                     dec = 15
                 Case Else
-                    dec = Integer.Parse(ar(i))
+                    dec = Integer.Parse(d(i))
             End Select
 
             If i = 0 Then
