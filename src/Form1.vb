@@ -294,7 +294,7 @@ Public Class Form1
         End If
 
         ret = iMsg("読込みを開始します。" + vbCrLf + "宜しいですか？", 24, "開始？", "DOK", Col, Me)
-        If ret = 7 Then Exit Sub
+        If ret = vbNo Then Exit Sub
 
         Dim strLin As String
         Dim Wkari() As String
